@@ -34,7 +34,7 @@ Module SunDriver
         '                       COMPARISON TEST SOUTH and 15 WEST
         '===========================================================================
 
-        Dim z As New StreamWriter("c:\Documents and Settings\bravelix\My Documents\Visual Studio Projects\SunCls\out.txt")
+        Dim z As New StreamWriter("out.txt")
         ' Test Daily Sweep.
 
         Dim AngleH As Double = 75 * RadPerDeg
