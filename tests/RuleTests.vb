@@ -31,6 +31,20 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub EqnTparmTakesTheNovemberAndDecemberEntriesOfTheTable()
+        ' 20 Nov is day 324, next to the 13.8 entry; 20 Dec, day 354, is near the 1.6 entry.
+        Dim nov As New Global.SunCls.SunCls(20, 11, 2001, 12.0, 0, 45 * RadPerDeg, 0)
+        Dim dec As New Global.SunCls.SunCls(20, 12, 2001, 12.0, 0, 45 * RadPerDeg, 0)
+        Dim nov1 As New Global.CollectorCls.SunCls(20, 11, 2001, 12.0, 0, 45 * RadPerDeg, 0)
+        Dim dec1 As New Global.CollectorCls.SunCls(20, 12, 2001, 12.0, 0, 45 * RadPerDeg, 0)
+        Assert.Equal({324.0, 354.0, 324.0, 354.0}, {nov.DayOfYear, dec.DayOfYear, nov1.DayOfYear, dec1.DayOfYear})
+        Assert.InRange(nov.EqnTparm(), 13.7, 13.9)
+        Assert.InRange(dec.EqnTparm(), 2.8, 3.0)
+        Assert.InRange(nov1.EqnTparm(), 13.7, 13.9)
+        Assert.InRange(dec1.EqnTparm(), 2.8, 3.0)
+    End Sub
+
+    <Fact>
     Public Sub VectorClsDivideByZeroThrowsUnitizeKeepsZeroAndCrossHasAnOrder()
         Dim v As New Global.SunCls.VectorCls(3, 4, 0)
         Assert.Throws(Of Exception)(Function() v.Divide(0))
@@ -64,6 +78,22 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub CollectorEcurveClsRecomputesEficAndQOutWhenABaseInputChanges()
+        Dim col As New Global.CollectorCls.CollectorEcurveCls()
+        Dim oh As New OHSim.CollectorEcurveCls()
+        col.Ti = 120
+        oh.Ti = 120
+        col.Idn = 800
+        oh.Idn = 800
+        col.Area = 2
+        oh.Area = 2
+        Assert.Equal(0.8 - 90 / col.Icoltot, col.Efic, 9)
+        Assert.Equal(col.Efic * col.Icoltot * 2, col.QOut, 9)
+        Assert.Equal(0.8 - 90 / oh.Icoltot, oh.Efic, 9)
+        Assert.Equal(oh.Efic * oh.Icoltot * 2, oh.QOut, 9)
+    End Sub
+
+    <Fact>
     Public Sub TMYclsReadsConvertsAndIndexesTheYear()
         Dim tmy As New TMYwx.TMYcls()
         Assert.False(tmy.ReadTMYFile(Path.Combine(NewTempFolder(), "none.TM2")))
@@ -82,7 +112,7 @@ Public Class RuleTests
         Assert.Equal(-1.0, even.Ceil)
         Assert.Equal(-1, even.LastSnow)
         Dim odd As TMYwx.TMYstruc = tmy.TMYrecForDate(11, 4, 13)
-        Assert.Equal(1000.0, odd.Ceil, 2)
+        Assert.Equal(3281 * 3.281, odd.Ceil, 0)
         Assert.Equal(5, odd.LastSnow)
 
         Assert.Equal(New TMYwx.TMYstruc(), tmy.TMYrec(-1))

@@ -137,7 +137,7 @@ Public Class CollectorCls
     ''' A tilt of 0 gives an elevation of 90 degrees (normal straight up); a tilt of 90 gives a
     ''' horizontal normal.
     ''' </summary>
-    Protected Sub ReCalc()
+    Protected Overridable Sub ReCalc()
         ' This calc is for the energy striking the collector
 
         ' Isun = Idn * dot(colNor,SunVec) + Idif * 1/2(1+cos(slope))

@@ -18,8 +18,8 @@ Public Class CollectorEcurveCls
     
 
     ''' <summary>
-    ''' Setting base-class inputs (Area, Idn, SunVector...) runs only ReCalc, so Efic and QOut
-    ''' refresh only when one of the four setters below runs.
+    ''' Nothing is computed here; every setter, here or in the base class, then recomputes Efic
+    ''' and QOut through ReCalc.
     ''' </summary>
     Public Sub New()
         mSlope = -1.0
@@ -76,8 +76,12 @@ Public Class CollectorEcurveCls
         End Get
     End Property
 
+    Protected Overrides Sub ReCalc()
+        ReCalcECurve()
+    End Sub
+
     Private Sub ReCalcECurve()
-        ReCalc()
+        MyBase.ReCalc()
 
         Dim TdiffOverIColTot As Double
         ' Avoids dividing by a near-zero irradiance; forcing the ratio to 100 drives Efic to 0

@@ -30,7 +30,7 @@ Public Class SunCls
         New Double() {0.058, 0.06, 0.071, 0.097, 0.121, 0.134, 0.136, 0.122, 0.092, 0.073, 0.063, 0.057}
 
     Public ReadOnly EqnT as Double() = _ 
-        New Double() {-11.2,-13.9,-7.5,1.1,3.3,-1.4,-6.2,-2.4,7.5,15.0,4.0,13.8,1.6}
+        New Double() {-11.2,-13.9,-7.5,1.1,3.3,-1.4,-6.2,-2.4,7.5,15.0,13.8,1.6}
 
     Private mDayOfMonth as Integer
     Private mMonth as Integer                  'month

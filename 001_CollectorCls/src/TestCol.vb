@@ -31,8 +31,6 @@ Module TestCol
         CollectorECur.SunVector=ToSunVec
         CollectorECur.Idn = Sun.Idn
         CollectorECur.Idif = Sun.Idiffuse
-        ' Set after Idn and Idif because only these collector setters recompute Efic and QOut for
-        ' the new sun.
         CollectorECur.Ta = 84
         CollectorECur.Ti = 120
 

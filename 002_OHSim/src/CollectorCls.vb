@@ -111,9 +111,10 @@ Public Class CollectorCls
         mSunVec.Z = 0.707
         mIdn = 400.0
         mIhorzdif = 20.0
+        ReCalc()
     End Sub
 
-    Protected Sub ReCalc()
+    Protected Overridable Sub ReCalc()
         Dim a As Double
         'RecalSteps
         mColNor = VectorCls.AzElevVector(mAzimuth, 1.5706806F - mTilt)

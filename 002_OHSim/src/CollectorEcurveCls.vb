@@ -72,15 +72,20 @@ Public Class CollectorEcurveCls
         mYIntercept = 0.8
         mTi = 120.0F
         mTa = 30.0F
+        ReCalcECurve()
     End Sub
 
     ''' <summary>
-    ''' The base-class setters (Idn, Idif, SunVector, Area, Tilt, Azimuth) run only ReCalc, so Efic
-    ''' and QOut stay stale until Ti, Ta, Slope or YIntercept is set after them.
+    ''' The base-class setters (Idn, Idif, SunVector, Area, Tilt, Azimuth) run ReCalc, which also
+    ''' recomputes Efic and QOut here, so they always match the latest inputs.
     ''' </summary>
+    Protected Overrides Sub ReCalc()
+        ReCalcECurve()
+    End Sub
+
     Private Sub ReCalcECurve()
            'same as base class -- but also recalcate efficiency
-           ReCalc()
+           MyBase.ReCalc()
 
         Dim deltT As Double
         ' Below 0.1 of incident radiation the ratio would blow up, so 100 is used instead; with

@@ -118,9 +118,7 @@ Module OutHouse
             OHloss = HhouLoss * (Thou - Rec.Tdb)
             ' A warm hour gives 0.1 rather than zero, so the solar fraction below never divides by
             ' zero and every summed loss stays positive.
-            If OHloss < 0.0 Then OHloss = 0.1
-            ' Ta and Ti are set after the radiation inputs because only their setters recompute
-            ' Efic and QOut.
+            If OHloss <= 0.0 Then OHloss = 0.1
             COL.SunVector = sunvec
             COL.Idn = idn
             COL.Idif = idif

@@ -161,7 +161,7 @@ Public Class PlotFileCls
         Dim ir, np As Integer
         np = mRuns(ip).NoPoints
         For ir = 0 To np - 1
-            sw.WriteLine("{0} {1}", mRuns(ip).mPoints(ir).X, mRuns(ip).mPoints(ir).Y)
+            sw.WriteLine(String.Format(CultureInfo.InvariantCulture, "{0} {1}", mRuns(ip).mPoints(ir).X, mRuns(ip).mPoints(ir).Y))
         Next
 
     End Sub
@@ -174,13 +174,13 @@ Public Class PlotFileCls
     Public Sub DoPlot(ByRef FN As String)
         'write the plot file
         Dim sw As New StreamWriter(FN)
+        Try
         sw.WriteLine(Me.Title)
         sw.WriteLine(Me.XAxisLabel)
-        ' Numbers are formatted with the current culture, so the decimal separator depends on the
-        ' machine's locale.
-        sw.WriteLine("{0} {1} {2}", Me.XAxisLo, Me.XAxisHi, XAxisTick)
+        ' Numbers are written with a decimal point whatever the machine's locale.
+        sw.WriteLine(String.Format(CultureInfo.InvariantCulture, "{0} {1} {2}", Me.XAxisLo, Me.XAxisHi, XAxisTick))
         sw.WriteLine(Me.YAxisLabel)
-        sw.WriteLine("{0} {1} {2}", Me.YAxisLo, Me.YAxisHi, YAxisTick)
+        sw.WriteLine(String.Format(CultureInfo.InvariantCulture, "{0} {1} {2}", Me.YAxisLo, Me.YAxisHi, YAxisTick))
 
         If mNextRun > 0 Then
             Dim ip As Integer
@@ -189,7 +189,9 @@ Public Class PlotFileCls
                 PlotRun(ip, sw)
             Next
         End If
-        sw.Close()
+        Finally
+            sw.Close()
+        End Try
     End Sub
 
     Private Function Xscl(ByVal X As Single) As Single

@@ -5,7 +5,7 @@ Imports System.IO
 
 Public Class RadOnColForm
 
-	Private Const DegToRad As Double = 0.017453225329518318
+	Private Const DegToRad As Double = Math.PI / 180
 
 	Public Sub New()
 		MyBase.New()

@@ -23,7 +23,7 @@ Public Class SunCls
 
     ' These need to go from -11.2 to 1.6 for EqnT interpolation to work.
     Public ReadOnly EqnT() As Double = New Double() {-11.2, -13.9, -7.5, 1.1, 3.3, -1.4, -6.2, -2.4, _
-                                          7.5, 15.0, 4, 13.8, 1.6}
+                                          7.5, 15.0, 13.8, 1.6}
 
     Private mDayOfMonth As Integer
     Private mMonth As Integer
@@ -471,8 +471,7 @@ Public Class SunCls
         Dim ansB As Double
         Dim ansA As Double
 
-        ' Wraps from the 1.6 entry at day 0 to -11.2 at day 19.85. The loop below reads only the
-        ' first 12 entries of EqnT.
+        ' Wraps from the 1.6 entry at day 0 to -11.2 at day 19.85.
         If mDayOfYear < 19.85 Then
             ansA = 1.6
             ansB = -11.2

@@ -55,6 +55,7 @@ Public Class TMYcls
         wx(ix) = New TMYstruc
         ix += 1
         Dim s As String
+        Try
         Do
             s = sr.ReadLine
             If s Is Nothing Then
@@ -106,7 +107,7 @@ Public Class TMYcls
                 If wx(ix).Ceil = 77777 Then
                     wx(ix).Ceil = -1
                 Else
-                    wx(ix).Ceil = wx(ix).Ceil / 3.281
+                    wx(ix).Ceil = wx(ix).Ceil * 3.281
                 End If
                 wx(ix).WxNow = s.Substring(113, 10)
                 wx(ix).Precip = s.Substring(123, 3)
@@ -120,7 +121,9 @@ Public Class TMYcls
                 ix += 1
             End If
         Loop Until s Is Nothing
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
         Return True
     End Function
     Sub WxAtIx(ByVal ix As Integer)
