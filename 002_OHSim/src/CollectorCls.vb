@@ -104,7 +104,7 @@ Public Class CollectorCls
     Public Sub New()
         'set defaults
         mArea = 1.0
-        mTilt = 1.5706806491855887
+        mTilt = 90.0 / DegPerRad
         mAzimuth = 0.0
         mSunVec.X = 0.707
         mSunVec.Y = 0.0
@@ -115,24 +115,23 @@ Public Class CollectorCls
     End Sub
 
     Protected Overridable Sub ReCalc()
-        Dim a As Double
-        'RecalSteps
-        mColNor = VectorCls.AzElevVector(mAzimuth, 1.5706806F - mTilt)
+        Dim SunDotCol As Double
+        mColNor = VectorCls.AzElevVector(mAzimuth, 90 / DegPerRad - mTilt)
         ' The dot product is used as the cosine of the incidence angle.
-        a = mColNor.Dot(mSunVec)
-        mIncidAngle = Math.Acos(a)
+        SunDotCol = mColNor.Dot(mSunVec)
+        mIncidAngle = Math.Acos(SunDotCol)
         ' A negative cosine means the sun is behind the collector plane, so direct gain is zeroed
         ' and the angle is set to 90 degrees.
-        If a < 0.0 Then 'sanity checks Night
-            a = 0.0
-            mIncidAngle = 1.5706806F
+        If SunDotCol < 0.0 Then 'sanity checks Night
+            SunDotCol = 0.0
+            mIncidAngle = 90 / DegPerRad
         End If
-        mIcoldir = mIdn * a
+        mIcoldir = mIdn * SunDotCol
         ' Isotropic sky view factor: tilt 0 keeps all of the horizontal diffuse, and tilt 90
         ' degrees keeps half.
         mIcoldif = mIhorzdif * ((1.0 + Math.Cos(mTilt)) / 2.0)
         ' Example: Idn 400, cosine 0.707 and Ihorzdif 20 at vertical tilt give 282.8 + 10 = 292.8.
-        mIcoltot = mIdn * a + mIcoldif
+        mIcoltot = mIdn * SunDotCol + mIcoldif
     End Sub
 
     Public Sub Dump()

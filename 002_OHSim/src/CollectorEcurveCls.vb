@@ -87,18 +87,18 @@ Public Class CollectorEcurveCls
            'same as base class -- but also recalcate efficiency
            MyBase.ReCalc()
 
-        Dim deltT As Double
+        Dim TdiffOverIColTot As Double
         ' Below 0.1 of incident radiation the ratio would blow up, so 100 is used instead; with
         ' the defaults that gives 0.8 - 100, which is clamped to zero.
         If Icoltot < 0.1 Then
-            deltT = 100.0
+            TdiffOverIColTot = 100.0
         Else
-            deltT = (mTi - mTa) / Icoltot
+            TdiffOverIColTot = (mTi - mTa) / Icoltot
         End If
 
-        ' Example: Ti 120, Ta 30 and Icoltot 300 give deltT 0.3, so with the defaults Efic = 0.8 -
+        ' Example: Ti 120, Ta 30 and Icoltot 300 give a ratio of 0.3, so with the defaults Efic = 0.8 -
         ' 0.3 = 0.5 and QOut = 150 per unit of area.
-        mEfic = mYIntercept + deltT * mSlope
+        mEfic = mYIntercept + TdiffOverIColTot * mSlope
         If mEfic < 0.0 Then mEfic = 0.0
         mQout = mEfic * Icoltot * mArea
 
