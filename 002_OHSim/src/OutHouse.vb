@@ -49,7 +49,7 @@ Module OutHouse
         Thou = 70.0 'House setpoint temp degF
         ColArea = 200.0
         ColAzimuth = 0 'degrees South
-        ColTilt = 1.5706806 'radians
+        ColTilt = 90 / DegPerRad 'radians
         ReflecFactor = 1.1
         ColYIntercept = 0.737
         ColSlope = -0.805
@@ -59,11 +59,11 @@ Module OutHouse
         Dim OH As OHstruc
         Dim sunvec As New VectorCls()
         Dim Area As Single = 1.0
-        Dim fand As Single
+        Dim Efic As Single
         Dim OHloss As Single
         Dim Qcol As Single
         Dim Qnet, Qfurnace As Single
-        Dim Qout As Single
+        Dim HtFrac As Single
         Dim StartOHRecNo As Integer
         Dim EndOHRecNo As Integer
         Dim Rec As TMYstruc
@@ -81,9 +81,9 @@ Module OutHouse
         COL.Slope = ColSlope
         COL.YIntercept = ColYIntercept
 
-        ' Tmax is the working tank temperature and Tmin the floor below which no heat is drawn
+        ' Tstor is the working tank temperature and Tmin the floor below which no heat is drawn
         ' from the tank.
-        Dim Tmax As Single = 100.0
+        Dim Tstor As Single = 100.0
         Dim Tmin As Single = 90.0
 
         If Not TS.ReadTMYFile(WxFileName) Then
@@ -125,28 +125,28 @@ Module OutHouse
             COL.Ta = Rec.Tdb
             ' The collector inlet is taken as the current tank temperature, so a hotter tank
             ' lowers efficiency.
-            COL.Ti = Tmax
-            fand = COL.Efic
+            COL.Ti = Tstor
+            Efic = COL.Efic
             Qcol = COL.QOut
             ' Collected heat raises the tank by Qcol / Wstor; for example, 40000 into 4000 per
             ' degree raises it 10 degrees.
-            Tmax += Qcol / Wstor
+            Tstor += Qcol / Wstor
 
             ' Heat available above Tmin; at the start this is (100 - 90) * 4000 = 40000.
-            Qnet = (Tmax - Tmin) * Wstor * Area
+            Qnet = (Tstor - Tmin) * Wstor * Area
             ' The tank covers the loss when it can; otherwise it drops to Tmin and the furnace
             ' supplies the rest.
             If Qnet > OHloss Then
-                Tmax -= OHloss / (Wstor * Area)
+                Tstor -= OHloss / (Wstor * Area)
                 Qfurnace = 0.0
             Else
-                Tmax = Tmin
+                Tstor = Tmin
                 Qfurnace = OHloss - Qnet
             End If
 
             ' Hourly solar fraction; it is not capped, so it exceeds 1 whenever collection beats
             ' the loss.
-            Qout = Qcol / OHloss
+            HtFrac = Qcol / OHloss
 
             ' Records are numbered 1 to 8760, one per hour of a 365-day year.
             If RecIndex = 8760 Then
@@ -164,10 +164,10 @@ Module OutHouse
             OH.Idn = idn
             OH.Idif = idif
             OH.Itot = idn + idif
-            OH.Tstor = Tmax
+            OH.Tstor = Tstor
             OH.QColOut = Qcol
-            OH.Efic = fand
-            OH.HtFrac = Qout
+            OH.Efic = Efic
+            OH.HtFrac = HtFrac
             OH.QHouLoss = OHloss
             OH.THou = Thou
             OH.Qfurnace = Qfurnace
@@ -233,10 +233,8 @@ Module OutHouse
     ''' header.
     ''' </summary>
     Sub YearByHour(ByVal DoSums As Boolean, ByVal f As System.IO.StreamWriter)
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             WriteOH(OHrec, f)
             If OHrec.Hour = 24 Then
                 If DoSums Then
@@ -249,10 +247,8 @@ Module OutHouse
     End Sub
 
     Sub MonthByHour(ByVal Month As Integer, ByVal f As System.IO.StreamWriter)
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             If OHrec.Month = Month Then
                 WriteOH(OHrec, f)
             End If
@@ -260,10 +256,8 @@ Module OutHouse
     End Sub
 
     Sub DayByHour(ByVal Month As Integer, ByVal Day As Integer, ByVal f As System.IO.StreamWriter)
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             If OHrec.Month = Month And OHrec.Day = Day Then
                 WriteOH(OHrec, f)
             End If
@@ -271,11 +265,9 @@ Module OutHouse
     End Sub
 
     Sub DaySum(ByVal Month As Integer, ByVal Day As Integer, ByVal f As System.IO.StreamWriter)
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
         Dim DayOHS As New OHstruc()
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             If OHrec.Month = Month And OHrec.Day = Day Then
                 DayOHS.QColOut += OHrec.QColOut
                 DayOHS.QHouLoss += OHrec.QHouLoss
@@ -292,11 +284,9 @@ Module OutHouse
     End Sub
 
     Sub MonthSum(ByVal Month As Integer, ByVal f As System.IO.StreamWriter)
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
         Dim MonOHS As New OHstruc()
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             If OHrec.Month = Month Then
                 MonOHS.QColOut += OHrec.QColOut
                 MonOHS.QHouLoss += OHrec.QHouLoss
@@ -315,11 +305,9 @@ Module OutHouse
 
 
     Sub YearSum(ByVal f As System.IO.StreamWriter)
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
         Dim YearOHS As New OHstruc()
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             YearOHS.QColOut += OHrec.QColOut
             YearOHS.QHouLoss += OHrec.QHouLoss
             YearOHS.Qfurnace += OHrec.Qfurnace
@@ -331,13 +319,11 @@ Module OutHouse
     End Sub
 
     Function TambLow() As Single
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
         ' Sentinels: 500 here and -100 in TambHigh are returned unchanged when the list is empty,
         ' and temperatures are assumed to lie between them.
         TambLow = 500.0
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             If OHrec.Tamb < TambLow Then
                 TambLow = OHrec.Tamb
             End If
@@ -345,11 +331,9 @@ Module OutHouse
     End Function
 
     Function TambHigh() As Single
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
         TambHigh = -100.0
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             If OHrec.Tamb > TambHigh Then
                 TambHigh = OHrec.Tamb
             End If
@@ -357,11 +341,9 @@ Module OutHouse
     End Function
 
     Function IdnHigh() As Single
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
         IdnHigh = -50.0
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             If OHrec.Idn > IdnHigh Then
                 IdnHigh = OHrec.Idn
             End If
@@ -369,11 +351,9 @@ Module OutHouse
     End Function
 
     Function TstorHigh() As Single
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
         TstorHigh = -50.0
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             If OHrec.Tstor > TstorHigh Then
                 TstorHigh = OHrec.Tstor
             End If
@@ -381,11 +361,9 @@ Module OutHouse
     End Function
 
     Function TstorLow() As Single
-        Dim OH As OHstruc
         Dim OHrec As OHstruc
         TstorLow = 500.0
-        For Each OH In OHlist
-            OHrec = CType(OH, OHstruc)
+        For Each OHrec In OHlist
             If OHrec.Tstor < TstorLow Then
                 TstorLow = OHrec.Tstor
             End If
@@ -434,9 +412,8 @@ Module OutHouse
         End If
         Console.WriteLine("Done")
         Console.WriteLine("Hit <enter> to continue")
-        Dim Answer As String
         ' Waits for Enter so the console window stays open.
-        Answer = Console.ReadLine()
+        Console.ReadLine()
     End Sub
     ''' <summary>
     ''' One report row: an hour (Code H) or a day, month or year total (D, M, Y); totals fill only
