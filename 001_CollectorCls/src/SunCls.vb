@@ -239,10 +239,8 @@ Public Class SunCls
                 ReCalc()
             End If
             ' flip the Y vector so negative is east, vector is positive
-            Dim RetVec as vectorCls
             ' A fresh vector is built on each call, so changing it leaves mSunVec untouched.
-            RetVec = New VectorCls(mSunVec.X, -mSunVec.Y, mSunVec.Z)
-            Return (RetVec)
+            Return New VectorCls(mSunVec.X, -mSunVec.Y, mSunVec.Z)
         End Get
     End Property
     ' extra-terrestrial intensity (watts per meter^2, normal)
@@ -386,7 +384,7 @@ Public Class SunCls
         Dim Cparam as Double
         Cparam = Cparm()
         ' Reads the Idn getter, which returns the mIdn just set because UpToDate is already True.
-        mIdiffuse  = Idn * Cparm()
+        mIdiffuse  = Idn * Cparam
         mItotal = mIdn + mIdiffuse
         ' The total contribution to direct horizontal surface on earth
         mIHorz = mIdn * Math.Sin(mAltAng) + MIdiffuse

@@ -222,8 +222,7 @@ Public Class SunCls
     Public ReadOnly Property ToSunVector() As VectorCls
         Get
             If Not UpToDate Then ReCalc()
-            Dim tempV As New VectorCls(mSunVec.X, -mSunVec.Y, mSunVec.Z)
-            Return tempV
+            Return New VectorCls(mSunVec.X, -mSunVec.Y, mSunVec.Z)
         End Get
     End Property
 
@@ -297,7 +296,7 @@ Public Class SunCls
 
         ' 15 degrees per hour from solar noon, negative before noon. Example: ASThr 15.5 gives
         ' 52.5 degrees, 0.916 rad.
-        mHrAng = (CDbl(mASTHr) - 12) * 15 * RadPerDeg
+        mHrAng = (mASTHr - 12) * 15 * RadPerDeg
         ' See Equations 3.10
         mAltAng = Asin(Cos(mLatitude) * Cos(mDeclination) * Cos(mHrAng) + Sin(mLatitude) * Sin(mDeclination))
 
@@ -353,7 +352,7 @@ Public Class SunCls
             mIdn = 0
         End If
 
-        mIdiffuse = Idn * Cparm()    ' For sunny/cloudless day, Diff is always the same fraction of normal.
+        mIdiffuse = Idn * CParam    ' For sunny/cloudless day, Diff is always the same fraction of normal.
 
         ' Sum of normal direct and diffuse, with no surface angle applied.
         mItotal = mIdn + mIdiffuse
