@@ -34,7 +34,7 @@ Module SunDriver
         '                       COMPARISON TEST SOUTH and 15 WEST
         '===========================================================================
 
-        Dim z As New StreamWriter("out.txt")
+        Dim OutFile As New StreamWriter("out.txt")
         ' Test Daily Sweep.
 
         Dim AngleH As Double = 75 * RadPerDeg
@@ -44,26 +44,26 @@ Module SunDriver
         Dim A15W As VectorCls = VectorCls.AzElevVector(-1.570790242721559, AngleH)
         ' A normal at 42 degrees elevation is a 48 degree tilt facing azimuth 0. This panel fills
         ' the columns headed 48.
-        Dim AL90 As VectorCls = VectorCls.AzElevVector(0, AngleL)
+        Dim ALat As VectorCls = VectorCls.AzElevVector(0, AngleL)
 
         Day = 21
         Month = 1
         Year = 2003
         ASThr = 12.0
         [Long] = 0
-        Lat = 0.78539514541625977
+        Lat = 45 * RadPerDeg
         Alt = 0
-        z.WriteLine("Comparison of panel at az = West, Tilt = 15 deg to a panel at Az = 0, Tilt = Lat")
+        OutFile.WriteLine("Comparison of panel at az = West, Tilt = 15 deg to a panel at Az = 0, Tilt = Lat")
 
-        z.WriteLine()
+        OutFile.WriteLine()
         sun = New SunCls(Day, Month, Year, ASThr, [Long], Lat, Alt)
         Dim CumIcum As Double = 0
-        Dim Icum30 As Double = 0
+        Dim IcumL As Double = 0
         ' Only Month changes on the shared object. Day 21 and the site stay fixed, so every month
         ' is sampled on its 21st.
         For Month = 1 To 12
             Dim hi As Double = 0
-            Dim hBlock30 As Double = 0
+            Dim hiL As Double = 0
             sun.Month = Month
 
             '===============================================
@@ -71,7 +71,7 @@ Module SunDriver
             ' For each month, list every hour's Idirnormal, IDiffuse and totals
             Dim StartHr As Double = Floor(CDec(sun.Sunrise))
             Dim EndHr As Double = Floor(CDec(sun.Sunset)) + 1
-            z.WriteLine("Month Hr    Az  Elev   Idn   Dir   Idif   Itot | Idir48  Idif   Itot48")
+            OutFile.WriteLine("Month Hr    Az  Elev   Idn   Dir   Idif   Itot | Idir48  Idif   Itot48")
             For Hr As Double = StartHr To EndHr
                 sun.ASThr = Hr
                 Dim Az As Double = sun.AzimuthAng()
@@ -91,27 +91,27 @@ Module SunDriver
                     ' of the month.
                     hi += Itot
 
-                    Dim IdirL As Double = sun.Idn * SunVec.Dot(AL90)
+                    Dim IdirL As Double = sun.Idn * SunVec.Dot(ALat)
                     If IdirL < 0 Then IdirL = 0
-                    Dim Itot30 As Double = IdirL + Idif
-                    hBlock30 += Itot30
-                    z.WriteLine("{0,4:N0}{1,5:N1}{2,5:N0}{3,5:N0} {4,6:N0} {5,6:N0} {6,6:N0} {7,6:N0} {8,6:N0} {9,6:N0} {10,6:N0}", _
-                        Month, Hr, Az * DegPerRad, Elev * DegPerRad, Idn, IdirT, Idif, Itot, IdirL, Idif, Itot30)
+                    Dim ItotL As Double = IdirL + Idif
+                    hiL += ItotL
+                    OutFile.WriteLine("{0,4:N0}{1,5:N1}{2,5:N0}{3,5:N0} {4,6:N0} {5,6:N0} {6,6:N0} {7,6:N0} {8,6:N0} {9,6:N0} {10,6:N0}", _
+                        Month, Hr, Az * DegPerRad, Elev * DegPerRad, Idn, IdirT, Idif, Itot, IdirL, Idif, ItotL)
 
 
                 End If
 
             Next
-            z.WriteLine(" Month   Day    Icum    Icum45")
-            z.WriteLine("  {0,6:D} {1,6:D}  {2,6:N0}  {3,6:N0}", Month, Day, hi, hBlock30)
+            OutFile.WriteLine(" Month   Day    Icum    Icum45")
+            OutFile.WriteLine("  {0,6:D} {1,6:D}  {2,6:N0}  {3,6:N0}", Month, Day, hi, hiL)
             CumIcum = CumIcum + (hi * 30)
-            Icum30 = Icum30 + (hBlock30 * 30)
+            IcumL = IcumL + (hiL * 30)
             ' This assumes we have 30 days in each month.
         Next
 
-        z.WriteLine("IcumYr = {0,10:N0}     IcumYr45 = {1,10:N0}", CumIcum, Icum30)
+        OutFile.WriteLine("IcumYr = {0,10:N0}     IcumYr45 = {1,10:N0}", CumIcum, IcumL)
 
-        z.Close()
+        OutFile.Close()
 
         Console.ReadLine()
     End Sub

@@ -9,8 +9,8 @@ Module SunTest1
 
     Public Sub Main()
 
-        Dim CumGoal As Double
-        Dim CumTot As Double
+        Dim CumIcumPanel As Double
+        Dim CumIcumHorz As Double
         ' A 300-line, 100-column buffer keeps the whole yearly table of hourly rows and headers on
         ' screen.
         Console.BufferWidth = 100
@@ -47,7 +47,7 @@ Module SunTest1
         Year = 2003
         ASThr = 12.0
         [Long] = 0
-        Lat = 0.78539514541625977
+        Lat = 45 * RadPerDeg
         Alt = 0
 
         Dim bAngle As Double = Lat
@@ -71,8 +71,8 @@ Module SunTest1
             Dim StartHr As Double = Floor(CDec(SunRadPanel.Sunrise))
             Dim EndHr As Double = Floor(CDec(SunRadPanel.Sunset)) + 1
             Console.WriteLine("Month Hr    Az  Elev Idirnor Idif   Itot |Idirpnl Idifpnl Itotpnl | Ihorz")
-            For ff As Double = StartHr To EndHr
-                SunRadPanel.ASThr = ff
+            For Hr As Double = StartHr To EndHr
+                SunRadPanel.ASThr = Hr
                 Dim Az As Double = SunRadPanel.AzimuthAng()
                 Dim Elev As Double = SunRadPanel.AltAng()
                 Dim dz As Double
@@ -100,7 +100,7 @@ Module SunTest1
                     hiPanel = hiPanel + IPnlTot
                     hiHorz = hiHorz + IHorz
                     Console.WriteLine("{0,4:N0}{1,5:N1}{2,5:N0}{3,5:N0} {4,6:N0} {5,6:N0} {6,6:N0} | {7,6:N0} {8,6:N0}  {9,6:N0}  |{10,6:N0} {11,6:N1}", _
-                                    Month, ff, Az * DegPerRad, Elev * DegPerRad, Idn, Idif, Itot, IpnlDir, IDifPnl, IPnlTot, IHorz, dz * DegPerRad)
+                                    Month, Hr, Az * DegPerRad, Elev * DegPerRad, Idn, Idif, Itot, IpnlDir, IDifPnl, IPnlTot, IHorz, dz * DegPerRad)
                 End If
 
 
@@ -112,14 +112,14 @@ Module SunTest1
 
             ' This assumes we have 30 days in each month.
             CumIcum = CumIcum + (hi * 30.0)
-            CumGoal = CumGoal + (hiPanel * 30.0)
-            CumTot = CumTot + (hiHorz * 30.0)
+            CumIcumPanel = CumIcumPanel + (hiPanel * 30.0)
+            CumIcumHorz = CumIcumHorz + (hiHorz * 30.0)
         Next
 
         Console.WriteLine()
         Console.WriteLine("APROXIMATE  IcumYr        = {0,10:N0}", CumIcum)
-        Console.WriteLine("APROXIMATE  Icum Panel Yr = {0,10:N0}", CumGoal)
-        Console.WriteLine("APROXIMATE  Icum Horz  Yr = {0,10:N0}", CumTot)
+        Console.WriteLine("APROXIMATE  Icum Panel Yr = {0,10:N0}", CumIcumPanel)
+        Console.WriteLine("APROXIMATE  Icum Horz  Yr = {0,10:N0}", CumIcumHorz)
 
         Console.WriteLine("hit return")
         Console.ReadLine()
