@@ -261,9 +261,9 @@ Module RadOnCol
         ' Indices 0 to 13 exist, but only 1 to 12 are filled and printed.
         Dim MonthYear(13) As DayRec
         Dim YearOutStream As StreamWriter   ' YearOut stream 
-        ' MonthYearSum accumulates IdnCum, MonthDaySum IdifCum, DayOfYear IcoldirCum and YearSum
-        ' IcoldifCum, all per square foot over the twelve sample days.
-        Dim YearSum As Double, DayOfYear As Double, MonthYearSum As Double, MonthDaySum As Double
+        ' Sums of IdnCum, IdifCum, IcoldirCum and IcoldifCum, all per square foot over the twelve
+        ' sample days.
+        Dim IcoldifSum As Double, IcoldirSum As Double, IdnSum As Double, IdifSum As Double
         Dim I As Short, J As Short
 
         ' dimension an array to hold data for the entire year
@@ -284,10 +284,10 @@ Module RadOnCol
             MonthYear(I) = SunnyDay(I, Day, Tilt, Azimuth, Area, Latitude, Altitude, outStreamDay)
 
             ' Caclulate some sums 
-            MonthYearSum += MonthYear(I).IdnCum
-            MonthDaySum += MonthYear(I).IdifCum
-            DayOfYear += MonthYear(I).IcoldirCum
-            YearSum += MonthYear(I).IcoldifCum
+            IdnSum += MonthYear(I).IdnCum
+            IdifSum += MonthYear(I).IdifCum
+            IcoldirSum += MonthYear(I).IcoldirCum
+            IcoldifSum += MonthYear(I).IcoldifCum
         Next
 
         ' Write out the values 
@@ -310,8 +310,8 @@ Module RadOnCol
                     MonthYear(J).IdnCum, MonthYear(J).IdifCum, MonthYear(J).IdnCum + MonthYear(J).IdifCum, _
                     Area * MonthYear(J).IcoldirCum, Area * MonthYear(J).IcoldifCum, Area * MonthYear(J).IcoldifCum + Area * MonthYear(J).IcoldirCum)
             Next
-            YearOutStream.WriteLine("Sum,,{0,6:F0}, {1,6:F0},{2,6:F0},{3,10:F0},{4,10:F0},{5,10:F0}", MonthYearSum, MonthDaySum, _
-                                    MonthYearSum + MonthDaySum, Area * DayOfYear, Area * YearSum, Area * DayOfYear + Area * YearSum)
+            YearOutStream.WriteLine("Sum,,{0,6:F0}, {1,6:F0},{2,6:F0},{3,10:F0},{4,10:F0},{5,10:F0}", IdnSum, IdifSum, _
+                                    IdnSum + IdifSum, Area * IcoldirSum, Area * IcoldifSum, Area * IcoldirSum + Area * IcoldifSum)
 
             YearOutStream.WriteLine()
             YearOutStream.WriteLine("Radiation in BTU/day")
@@ -340,8 +340,8 @@ Module RadOnCol
             Next
 
             YearOutStream.WriteLine("Sum       {0,6:F0}  {1,6:F0} {2,6:F0} {3,10:F0} {4,10:F0} {5,10:F0}", _
-            MonthYearSum, MonthDaySum, MonthYearSum + MonthDaySum, Area * DayOfYear, Area * YearSum, _
-            Area * DayOfYear + Area * YearSum)
+            IdnSum, IdifSum, IdnSum + IdifSum, Area * IcoldirSum, Area * IcoldifSum, _
+            Area * IcoldirSum + Area * IcoldifSum)
 
             YearOutStream.WriteLine()
             YearOutStream.WriteLine("Radiation in BTU/day")
