@@ -10,10 +10,10 @@ Public Class PlotFileCls
     'will be read by R code to do plot...independent of R.net platform
     Private Const mMaxRuns As Integer = 25
     Private mRuns(mMaxRuns) As RunCls
-    Private mNextRun As Object = 0
-    Private mTitle As Object = "Plot"
-    Private mXAxisLabel As Object = "X Axis"
-    Private mYAxisLabel As Object = "Y Axis"
+    Private mNextRun As Integer = 0
+    Private mTitle As String = "Plot"
+    Private mXAxisLabel As String = "X Axis"
+    Private mYAxisLabel As String = "Y Axis"
     Private mRunsDefined As Boolean = False
 
     Public Property Title() As String
@@ -196,16 +196,12 @@ Public Class PlotFileCls
 
     Private Function Xscl(ByVal X As Single) As Single
         'scale X to physical
-        Dim XS As Single
-        XS = X * mXscale + mLM
-        Return XS
+        Return X * mXscale + mLM
     End Function
 
     Private Function Yscl(ByVal Y As Single, ByVal H As Integer) As Single
         'scale Y to physical
-        Dim YS As Single
-        YS = H - (Y * mYscale + mBM)
-        Return YS
+        Return H - (Y * mYscale + mBM)
     End Function
 
     Private mLM As Integer = 80

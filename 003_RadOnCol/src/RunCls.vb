@@ -43,7 +43,7 @@ Public Class RunCls
         mNexti = 0
         mLabel = RLab
         mColor = Col
-        mSymbol = CType(sym, Short)
+        mSymbol = sym
         mLineStyle = ls
         mLinesOn = True         'default is lines on
         SymbolsOn = True
@@ -63,8 +63,7 @@ Public Class RunCls
     Public Property Symbol() As Short
         'Symbol used to plot points in run
         Get
-            Dim iSym As Short = mSymbol
-            Return iSym
+            Return mSymbol
         End Get
         Set(ByVal Value As Short)
             ' Out of range values reset to 0 rather than to the nearest limit, so 11 and -1 both
@@ -80,8 +79,7 @@ Public Class RunCls
     Public Property LineStyle() As Short
         'Style for joining line segments
         Get
-            Dim iLS As Short = mLineStyle
-            Return iLS
+            Return mLineStyle
         End Get
         Set(ByVal Value As Short)
             ' Same rule as Symbol: a value outside 0 to 10 gives 0.
@@ -96,8 +94,7 @@ Public Class RunCls
     Public Property Color() As Short
         'Color
         Get
-            Dim iC As Short = mColor
-            Return iC
+            Return mColor
         End Get
         Set(ByVal Value As Short)
             ' Same rule as Symbol: a value outside 0 to 10 gives 0.
@@ -112,8 +109,7 @@ Public Class RunCls
     Public Property SymbolsOn() As Boolean
         'set to true of the symbols are plotted
         Get
-            Dim Tmp As Boolean = mSymbolsOn
-            Return Tmp
+            Return mSymbolsOn
         End Get
         Set(ByVal Value As Boolean)
             mSymbolsOn = Value
@@ -123,8 +119,7 @@ Public Class RunCls
     Public Property LinesOn() As Boolean
         'set to true of the lines are plotted
         Get
-            Dim Tmp As Boolean = mLinesOn
-            Return Tmp
+            Return mLinesOn
         End Get
         Set(ByVal Value As Boolean)
             mLinesOn = Value
@@ -134,16 +129,14 @@ Public Class RunCls
     Public ReadOnly Property NoPoints() As Integer
         'Return the number of points in the run
         Get
-            Dim itm As Integer = mNexti
-            Return itm
+            Return mNexti
         End Get
     End Property
 
     Public Sub Add(ByVal X As Single, ByVal Y As Single)
         'Add a point to the run
         If mNexti < mMaxPts Then
-            Dim P As New PointS(X, Y)
-            mPoints(mNexti) = P
+            mPoints(mNexti) = New PointS(X, Y)
             mNexti += 1
         End If
 
