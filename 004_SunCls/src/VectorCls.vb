@@ -60,9 +60,7 @@ Public Class VectorCls
     End Function
     Public Function Negate() As VectorCls
         'create the negative of the input vector
-        Dim N As VectorCls
-        N = New VectorCls(-mX, -mY, -mZ)
-        Return N
+        Return New VectorCls(-mX, -mY, -mZ)
     End Function
     Public Function Null() As Boolean
         ' Each component is tested on its own against the 1e-6 tolerance, not the magnitude.
@@ -77,16 +75,12 @@ Public Class VectorCls
     Public Function Add(ByVal B As VectorCls) As VectorCls
         'create the sum of two vectors
         'add by component
-        Dim A As VectorCls
-        A = New VectorCls(mX + B.X, mY + B.Y, mZ + B.Z)
-        Return A
+        Return New VectorCls(mX + B.X, mY + B.Y, mZ + B.Z)
     End Function
     Public Function Subtract(ByVal B As VectorCls) As VectorCls
         'create the difference of two vectors
         'subtract by component
-        Dim A As VectorCls
-        A = New VectorCls(mX - B.X, mY - B.Y, mZ - B.Z)
-        Return A
+        Return New VectorCls(mX - B.X, mY - B.Y, mZ - B.Z)
     End Function
     Public Function Dot(ByVal B As VectorCls) As Double
         'create the dot product of two vectors
@@ -101,18 +95,14 @@ Public Class VectorCls
         'i	j	k
         'A.X	A.Y	A.Z
         'B.X	B.Y	B.Z
-        Dim A As VectorCls
         ' Order matters: A.Cross(B) is the negation of B.Cross(A). Example: (1,0,0) crossed with
         ' (0,1,0) gives (0,0,1).
-        A = New VectorCls(mY * B.Z - mZ * B.Y, mZ * B.X - mX * B.Z, mX * B.Y - mY * B.X)
-        Return A
+        Return New VectorCls(mY * B.Z - mZ * B.Y, mZ * B.X - mX * B.Z, mX * B.Y - mY * B.X)
     End Function
     Public Function Multiply(ByVal MM As Double) As VectorCls
         'create a vector which is a scalar multiple of a vector
         'multiply each component
-        Dim A As VectorCls
-        A = New VectorCls(mX * MM, mY * MM, mZ * MM)
-        Return A
+        Return New VectorCls(mX * MM, mY * MM, mZ * MM)
     End Function
     Public Function Divide(ByVal M As Double)
         'create a vector which is the quotient of a vector and a scalar
@@ -120,9 +110,7 @@ Public Class VectorCls
         If M = 0 Then
             Throw New Exception("VectorCls:Divide: div by zero")
         End If
-        Dim A As VectorCls
-        A = New VectorCls(mX / M, mY / M, mZ / M)
-        Return A
+        Return New VectorCls(mX / M, mY / M, mZ / M)
     End Function
     Public Shared Function AzElevVector(ByVal Azimuth As Double, ByVal Elev As Double) As VectorCls
         'angles in radians
